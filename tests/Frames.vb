@@ -1,0 +1,54 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Writes 320x240 frames into a new temporary folder and opens the window on them through its
+''' own load button.
+''' </summary>
+Module Frames
+
+    Function NewFolder() As String
+        NewFolder = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Directory.CreateDirectory(NewFolder)
+    End Function
+
+    ''' <summary>A 32-bit frame whose pixel (x, y) is paint(x, y), or black without paint.</summary>
+    Function WriteFrame(ByVal folder As String, ByVal name As String, Optional ByVal paint As Func(Of Integer, Integer, Color) = Nothing) As String
+        WriteFrame = Path.Combine(folder, name & ".bmp")
+        Using bmp As New Bitmap(320, 240)
+            For y As Integer = 0 To 239
+                For x As Integer = 0 To 319
+                    bmp.SetPixel(x, y, If(paint Is Nothing, Color.Black, paint(x, y)))
+                Next
+            Next
+            bmp.Save(WriteFrame, Imaging.ImageFormat.Bmp)
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' Once a second window (a dialog or a message box) opens above f, hands it to answer. The
+    ''' timer ticks inside that window's modal loop.
+    ''' </summary>
+    Sub WhenAsked(ByVal f As gp2x, ByVal answer As Action(Of Form))
+        Dim watch As New Timer With {.Interval = 50}
+        AddHandler watch.Tick, Sub()
+                                   Dim asked = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(d) d IsNot f)
+                                   If asked Is Nothing Then Return
+                                   watch.Dispose()
+                                   answer(asked)
+                               End Sub
+        watch.Start()
+    End Sub
+
+    ''' <summary>Shows a new window and loads the frames as a user does: load, the quoted paths as the file name, Open.</summary>
+    Function Open(ByVal ParamArray paths() As String) As gp2x
+        Dim f As New gp2x
+        f.Show()
+        WhenAsked(f, Sub(dialog)
+                         dialog.Controls.OfType(Of ComboBox)().First(Function(c) c.Text = "").Text = """" & String.Join(""" """, paths) & """"
+                         dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
+                     End Sub)
+        f.charger.PerformClick()
+        Return f
+    End Function
+
+End Module

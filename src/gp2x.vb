@@ -204,6 +204,7 @@ Partial Public Class gp2x
     Private Sub start()
         pertes = 0
         annulation = False
+        fini = False
         bplay.Enabled = False
         bpause.Enabled = False
         bstop.Enabled = False
@@ -402,6 +403,13 @@ Partial Public Class gp2x
                     map_bin(a * 40 + b + 1200 * frame) = ii
                     mapMirroirs(a * 40 + b + 1200 * frame) = 0
                     totalTiles = totalTiles + 1
+                    ' Checked as each tile is added, before the tile arrays run out.
+                    If totalTiles > 32500 Then
+                        MsgBox("too much tiles")
+                        fini = True
+                        annulation = True
+                        Exit Sub
+                    End If
                 End If
 
             Next
@@ -411,13 +419,6 @@ Partial Public Class gp2x
         Label1.Text = "expected total tiles: " & Int(totalTiles / (frame + 1) * nbframes)
 
         txtnbtiles.Text = totalTiles
-        ' Checked only once the whole frame is done, and one frame can add up to 1200 tiles.
-        If totalTiles > 32500 Then
-            MsgBox("too much tiles")
-            fini = True
-            annulation = True
-            Exit Sub
-        End If
     End Sub
 
     Private Function AbsPixels(ByVal tile As Integer, ByVal a As Byte, ByVal b As Byte)
@@ -897,7 +898,7 @@ Partial Public Class gp2x
         Dim indexBA As Byte
         Dim IndexPair As Byte
         Dim pairA() As Byte
-        Dim nb16bool As Int16
+        Dim nb16bool As Integer
         Dim longueurCCode As Byte
 
         If pass = 0 Then
@@ -1010,6 +1011,7 @@ Partial Public Class gp2x
                             For j = 0 To 15
                                 nb16bool = nb16bool + pairA(i * 16 + j) * 2 ^ (15 - j)
                             Next
+                            If nb16bool > &H7FFF Then nb16bool = nb16bool - &H10000
                             ecriture(nb16bool, 2, pass)
                             If pass = 0 Then tailleTiles = tailleTiles + 2
                         End If

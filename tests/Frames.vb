@@ -6,8 +6,9 @@
 ''' </summary>
 Module Frames
 
+    ' No dot in its name: the window takes the .k2x name up to the last dot of the text box.
     Function NewFolder() As String
-        NewFolder = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        NewFolder = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(NewFolder)
     End Function
 
@@ -39,16 +40,20 @@ Module Frames
         watch.Start()
     End Sub
 
-    ''' <summary>Shows a new window and loads the frames as a user does: load, the quoted paths as the file name, Open.</summary>
+    ''' <summary>Shows a new window and loads the frames into it.</summary>
     Function Open(ByVal ParamArray paths() As String) As gp2x
-        Dim f As New gp2x
-        f.Show()
+        Open = New gp2x
+        Open.Show()
+        LoadFrames(Open, paths)
+    End Function
+
+    ''' <summary>Loads the frames as a user does: load, the quoted paths as the file name, Open.</summary>
+    Sub LoadFrames(ByVal f As gp2x, ByVal paths() As String)
         WhenAsked(f, Sub(dialog)
-                         dialog.Controls.OfType(Of ComboBox)().First(Function(c) c.Text = "").Text = """" & String.Join(""" """, paths) & """"
+                         dialog.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = """" & String.Join(""" """, paths) & """"
                          dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
                      End Sub)
         f.charger.PerformClick()
-        Return f
-    End Function
+    End Sub
 
 End Module

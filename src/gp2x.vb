@@ -139,9 +139,9 @@ Partial Public Class gp2x
         If OpenFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
             If OpenFileDialog1.FileNames Is Nothing = False Then
                 'tableau ok
-                For i As Integer = 0 To OpenFileDialog1.FileNames.Length - 1
-                    ' images holds at most 201 paths; nbframes is only cleared by Reset, not
-                    ' by a new load.
+                nbframes = 0
+                ' The map holds MAX_FRAMES frames; further files are left out.
+                For i As Integer = 0 To Math.Min(OpenFileDialog1.FileNames.Length, MAX_FRAMES) - 1
                     images(i) = OpenFileDialog1.FileNames(i)
                     nbframes = nbframes + 1
                 Next

@@ -61,6 +61,22 @@ Public Class CompressTests
     End Sub
 
     <Fact>
+    Sub ALoadTakesAtMost200FramesAndAllOfThemCompress()
+        Dim folder = NewFolder()
+        Dim frames = Enumerable.Range(0, 202).Select(Function(n) Path.Combine(folder, "f" & n.ToString("000") & ".bmp")).ToArray()
+        WriteFrame(folder, "f000")
+        For Each frame In frames.Skip(1)
+            File.Copy(frames(0), frame)
+        Next
+        Using f = Open(frames)
+            Assert.Equal("200", f.nbimages.Text)
+            f.mode0.PerformClick()
+            Assert.Equal("OK", f.operation.Text)
+        End Using
+        Assert.Equal(200, BitConverter.ToInt16(File.ReadAllBytes(Path.Combine(folder, "f000.k2x")), 2))
+    End Sub
+
+    <Fact>
     Sub AbortCancelsWithoutAFileAndTheNextCompressionTakesEveryFrame()
         Dim folder = NewFolder()
         Dim frames = {GreyTile(folder, "g1", 60), GreyTile(folder, "g2", 120), GreyTile(folder, "g3", 180)}

@@ -26,6 +26,9 @@ Public Class Gp2xTests
             Assert.False(f.Timer1.Enabled)
             f.bstop.PerformClick()
             Assert.EndsWith("run01", f.nomimage.Text)
+            ' A new load replaces the frames, Reset or not.
+            LoadFrames(f, {WriteFrame(folder, "take01")})
+            Assert.Equal("1", f.nbimages.Text)
         End Using
     End Sub
 

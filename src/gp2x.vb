@@ -205,6 +205,8 @@ Partial Public Class gp2x
         pertes = 0
         annulation = False
         fini = False
+        ' Playback would swap the frame being read.
+        fpause()
         bplay.Enabled = False
         bpause.Enabled = False
         bstop.Enabled = False

@@ -61,6 +61,18 @@ Public Class CompressTests
     End Sub
 
     <Fact>
+    Sub PlayStopsWhenACompressionStartsSoEveryFrameIsRead()
+        Dim folder = NewFolder()
+        Using f = Open(Enumerable.Range(1, 8).Select(Function(n) GreyTile(folder, "g" & n, n * 20)).ToArray())
+            f.tol.Value = 0
+            f.bplay.PerformClick()
+            f.mode0.PerformClick()
+            Assert.False(f.Timer1.Enabled)
+            Assert.Equal("9", f.txtnbtiles.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Sub ALoadTakesAtMost200FramesAndAllOfThemCompress()
         Dim folder = NewFolder()
         Dim frames = Enumerable.Range(0, 202).Select(Function(n) Path.Combine(folder, "f" & n.ToString("000") & ".bmp")).ToArray()

@@ -922,7 +922,7 @@ Partial Public Class gp2x
             'création du pointeur de fichier
             bw = New System.IO.BinaryWriter(File.Create(NomFichierRLE))
 
-            ' The header is 20 bytes, little-endian: version, threshold, frame count, six zero
+            ' The header is 22 bytes, little-endian: version, threshold, frame count, six zero
             ' bytes, then tile count, tile data size and map size as Int32.
             bw.Write(version) '1 Octet
             bw.Write(threshold) '1 octet
@@ -1000,7 +1000,7 @@ Partial Public Class gp2x
 
                 'LigneBool
                 ecriture(codeLigne, 1, pass)
-                If pass = 0 Then tailleTiles = tailleTiles + 2
+                If pass = 0 Then tailleTiles = tailleTiles + 1
 
 
                 'écriture des boolTiles si pas IndexPair
@@ -1034,11 +1034,7 @@ Partial Public Class gp2x
                     ecriture(longueurCCode, 1, pass)
                 End While
                 If pass = 0 Then
-                    'ByteSup15 ajouté uniquement s'il y a juste 2 coul sur 16 vu que ça peut ajouter 0 à 4 octets
-                    tailleTiles = tailleTiles + 2
-                    If longueurLigne > 15 Then tailleTiles = tailleTiles + 2
-                    If longueurLigne > 31 Then tailleTiles = tailleTiles + 2
-                    If longueurLigne > 47 Then tailleTiles = tailleTiles + 2
+                    tailleTiles = tailleTiles + (longueurLigne + 1) \ 2
                 End If
 
                 'hexa Byte Out = 0
@@ -1073,15 +1069,7 @@ Partial Public Class gp2x
                     End If
                 Next
                 If pass = 0 Then
-                    tailleTiles = tailleTiles + nbcopSup15 / 2
-                    tailleTiles = tailleTiles + nbcopSup15 / 2
-                    If nbcopSup15 Mod 2 = 1 Then
-                        tailleTiles = tailleTiles + 2
-                    End If
-                End If
-                ' Keeps tailleTiles even after each tile.
-                If pass = 0 AndAlso tailleTiles Mod 2 = 1 Then
-                    tailleTiles = tailleTiles + 1
+                    tailleTiles = tailleTiles + nbcopSup15
                 End If
 
             Next

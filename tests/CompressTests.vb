@@ -35,6 +35,8 @@ Public Class CompressTests
         ' 0, 1 (columns reversed), 0, 0.
         Assert.Equal(64, BitConverter.ToInt16(k2x, k2x.Length - 1200))
         Assert.Equal(64, BitConverter.ToInt16(k2x, k2x.Length - 600))
+        ' Header, palette, tile data, map and mirror block: the sizes in the header place the map.
+        Assert.Equal(22 + 512 + BitConverter.ToInt32(k2x, 14) + BitConverter.ToInt32(k2x, 18) + 1200, k2x.Length)
     End Sub
 
     <Fact>

@@ -814,7 +814,7 @@ Partial Public Class gp2x
 
         'spotter les 256 plus grandes couleurs
         System.Array.Sort(topCoul65536)
-        seuil = topCoul65536(65999 - 255)
+        seuil = topCoul65536(66000 - 255)
         ' Fewer than 256 distinct colours leave a threshold of 0; raising it to 1 keeps unused
         ' colours out.
         If seuil = 0 Then seuil = 1

@@ -581,7 +581,9 @@ Partial Public Class gp2x
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         nomimage.Text = GetFileName(images(imageplay), True)
+        Dim previous As System.Drawing.Image = imag.Image
         imag.Image = System.Drawing.Image.FromFile(images(imageplay))
+        previous.Dispose()
         imageplay = imageplay + 1
 
 

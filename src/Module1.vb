@@ -36,7 +36,8 @@ Module Module1
         If RemoveExtention Then
             Dim Longueur As Long
             Longueur = InStrRev(GetDossier, ".", , vbBinaryCompare) - 1
-            If Longueur > 0 Then GetDossier = Left(GetDossier, Longueur)
+            ' Only a dot in the file name, after the last \ or /, starts an extension.
+            If Longueur > Math.Max(InStrRev(GetDossier, "\"), InStrRev(GetDossier, "/")) Then GetDossier = Left(GetDossier, Longueur)
         End If
     End Function
 
@@ -50,9 +51,9 @@ Module Module1
     Public Function GetFileExtention(ByVal sFileName As String, ByVal WithDot As Boolean) As String
         Dim iExtPos As Long
         iExtPos = InStrRev(sFileName, ".")
-        ' With no dot, this returns Nothing. Otherwise "a.txt" gives ".txt", or "txt" without the
-        ' dot.
-        If iExtPos Then GetFileExtention = Mid(sFileName, iExtPos + IIf(WithDot, 0, 1))
+        ' With no dot in the file name, this returns Nothing. Otherwise "a.txt" gives ".txt", or
+        ' "txt" without the dot.
+        If iExtPos > Math.Max(InStrRev(sFileName, "\"), InStrRev(sFileName, "/")) Then GetFileExtention = Mid(sFileName, iExtPos + IIf(WithDot, 0, 1))
     End Function
 
     Public Function GetFileFolder(ByVal LongFileName As String, ByVal PathSeparator As Boolean) As String

@@ -6,7 +6,6 @@
 ''' </summary>
 Module Frames
 
-    ' No dot in its name: the window takes the .k2x name up to the last dot of the text box.
     Function NewFolder() As String
         NewFolder = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(NewFolder)

@@ -49,6 +49,13 @@ Module Frames
     ''' <summary>Loads the frames as a user does: load, the quoted paths as the file name, Open.</summary>
     Sub LoadFrames(ByVal f As gp2x, ByVal paths() As String)
         WhenAsked(f, Sub(dialog)
+                         ' A later load opens in the folder of the last one: Mono's dialog locks up
+                         ' when Open is pressed while it still makes thumbnails of its images.
+                         Dim settled = Now.AddSeconds(1)
+                         While Now < settled
+                             Application.DoEvents()
+                             Threading.Thread.Sleep(10)
+                         End While
                          dialog.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = """" & String.Join(""" """, paths) & """"
                          dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
                      End Sub)

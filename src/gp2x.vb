@@ -1080,8 +1080,8 @@ Partial Public Class gp2x
             Dim compteurLine As Int16
             Dim compteurTile As Int16
             Dim iFrame As Int16
-            Dim LongMapBin(200) As Byte
-            Dim MapBin(200) As Int16
+            Dim LongMapBin(MAX_FRAMES) As Byte
+            Dim MapBin(MAX_FRAMES) As Int16
 
             If pass = 0 Then
                 tailleMap = 0
